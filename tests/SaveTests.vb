@@ -45,6 +45,8 @@ Public Class SaveTests
         Dim before As Integer = Requests()
         Assert.Equal({"Warning: Please check the approval status"}, Site.Messages(SaveOn(site, Site.InPatientBill, "txtRemark", "x")))
         Assert.Equal({"Warning: Please enter remarks"}, Site.Messages(SaveOn(site, Site.InPatientBill, "rptProcedure$ctl01$chkclose", "on")))
+        Assert.Equal({"Warning: Please enter rate"}, Site.Messages(SaveOn(site, Site.InPatientBill, "rptProcedure$ctl01$chkclose", "on", "txtRemark", "x", "rptProcedure$ctl01$txtRate", "0")))
+        Assert.Equal({"Warning: Please enter quantity"}, Site.Messages(SaveOn(site, Site.InPatientBill, "rptProcedure$ctl01$chkclose", "on", "txtRemark", "x", "rptProcedure$ctl01$txtQty", "0")))
         Assert.Equal({"Warning: Cash bill can return as cash only"}, Site.Messages(SaveOn(site, Site.InPatientBill, "rptProcedure$ctl01$chkclose", "on", "txtRemark", "x", "cmbcacr", "R")))
         Assert.Equal({"Warning: Available amount is  150"}, Site.Messages(SaveOn(site, Site.OutPatientBill, "rptProcedure$ctl02$chkclose", "on", "txtRemark", "x")))
         Assert.Equal(before, Requests())
@@ -60,6 +62,22 @@ Public Class SaveTests
         Assert.Equal({"Warning: Credit bill can return as cash or credit only"}, Site.Messages(SaveOn(site, Site.CreditBill, "rptProcedure$ctl01$chkclose", "on", "txtRemark", "x", "cmbcacr", "M")))
         Assert.Equal({"Warning: Unsettled credit bill can return as credit only"}, Site.Messages(SaveOn(site, Site.CreditBill, "rptProcedure$ctl01$chkclose", "on", "txtRemark", "x", "cmbcacr", "C")))
         Assert.Equal({"Info: Data saved successfully"}, Site.Messages(SaveOn(site, Site.CreditBill, "rptProcedure$ctl01$chkclose", "on", "txtRemark", "x", "cmbcacr", "R")))
+    End Sub
+
+    <Fact>
+    Public Sub RefundTypeRulesFollowTheVisitAndTheAdmission()
+        Dim site As Site = Site.SignedIn()
+        Dim opCredit As String = Site.OutPatientBill.Replace("cacr=C", "cacr=O")
+        Assert.Equal({"Warning: Unsettled OP credit only return as OP credit"}, Site.Messages(SaveOn(site, opCredit, "rptProcedure$ctl01$chkclose", "on", "txtRemark", "x", "cmbcacr", "C")))
+        Site.Query("UPDATE visit SET vsd_billgenerated = @p0", "Y")
+        Assert.Equal({"Warning: OP consolidate bill already generated. Bill cannot be return"}, Site.Messages(SaveOn(site, opCredit, "rptProcedure$ctl01$chkclose", "on", "txtRemark", "x")))
+        Assert.Equal({"Warning: Complimentary bill can return as complimentary only"}, Site.Messages(SaveOn(site, Site.InPatientBill.Replace("cacr=C", "cacr=M"), "rptProcedure$ctl01$chkclose", "on", "txtRemark", "x", "cmbcacr", "C")))
+        ' PT100 is in the ward; PT200, of the credit bill, was discharged on credit.
+        Assert.Equal({"Warning: Unsettled inPatient bill only return as inPatient"}, Site.Messages(SaveOn(site, Site.InPatientBill.Replace("cacr=C", "cacr=I"), "rptProcedure$ctl01$chkclose", "on", "txtRemark", "x", "cmbcacr", "C")))
+        Assert.Equal({"Warning: Bill Cannot be Return, Patient Discharged"}, Site.Messages(SaveOn(site, Site.CreditBill.Replace("cacr=R", "cacr=I"), "rptProcedure$ctl01$chkclose", "on", "txtRemark", "x")))
+        Site.Query("UPDATE hospital SET mhc_retassamebilltype = @p0", "N")
+        Assert.Equal({"Warning: Credit bill of discharged patient can return as cash or credit only"}, Site.Messages(SaveOn(site, Site.CreditBill.Replace("cacr=R", "cacr=I"), "rptProcedure$ctl01$chkclose", "on", "txtRemark", "x", "cmbcacr", "M")))
+        Assert.Equal(1, Requests())
     End Sub
 
     <Fact>
