@@ -2,7 +2,7 @@ Namespace Cylaza.Sysatro.CAS.Core
     ''' <summary>An IP bill item's refunds, requests and lab or radiology progress.</summary>
     Public Class BillingBLL
 
-        ''' <summary>RFN_RATE: the amount (rate times qty) requested and not cancelled for the item.</summary>
+        ''' <summary>RFN_RATE: the amount (rate times qty) requested and not cancelled for the item; the page passes "" as rfcType, which the query does not use.</summary>
         Public Function GetTotalQuantityRequested(ByVal bmcslno As String, ByVal pdcode As String, ByVal bmccnt As String, ByVal mhCode As String, ByVal rfcType As String) As DataTable
             Return Query("SELECT SUM(rfn_rate * rfn_qty) AS rfn_rate FROM refund_request_dtl WHERE bmc_slno = @p0 AND pd_code = @p1 AND rf_module_cnt = @p2 AND mh_code = @p3 AND rfc_cancel = 'N'", bmcslno, pdcode, bmccnt, mhCode)
         End Function
