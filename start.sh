@@ -4,7 +4,7 @@
 # server and nginx on 127.0.0.1:$PORT (8088), and prints the sign-in address and sample links.
 set -euo pipefail
 cd "$(dirname "$0")"
-top=$PWD site=$PWD/site port=${PORT:-8088}
+site=$PWD/site port=${PORT:-8088}
 packages=(mono-runtime mono-devel mono-fastcgi-server4 nginx-light postgresql curl llvm-14)
 if ! dpkg -s "${packages[@]}" >/dev/null 2>&1; then
   apt-get update -q

@@ -64,7 +64,7 @@ Public Class Site
             Dim attributes As Dictionary(Of String, String) = Attrs(input.Groups(1).Value)
             If Not attributes.ContainsKey("name") OrElse attributes.ContainsKey("disabled") Then Continue For
             Dim type As String = If(attributes.ContainsKey("type"), attributes("type"), "text")
-            If type = "button" OrElse (type = "checkbox" AndAlso Not attributes.ContainsKey("checked")) Then Continue For
+            If type = "button" OrElse type = "submit" OrElse (type = "checkbox" AndAlso Not attributes.ContainsKey("checked")) Then Continue For
             form(attributes("name")) = If(attributes.ContainsKey("value"), attributes("value"), If(type = "checkbox", "on", ""))
         Next
         For Each list As Match In Regex.Matches(page, "<select([^>]*)>(.*?)</select>", RegexOptions.Singleline)
