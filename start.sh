@@ -42,10 +42,12 @@ http {
   }
 }
 CONF
-pkill -f fastcgi-mono-server4 || true
-[ -f "$site/nginx.pid" ] && kill "$(cat "$site/nginx.pid")" 2>/dev/null || true
+for pidfile in "$site/fastcgi.pid" "$site/nginx.pid"; do
+  [ -f "$pidfile" ] && kill "$(cat "$pidfile")" 2>/dev/null || true
+done
 sleep 1
 nohup fastcgi-mono-server4 /applications=/:"$site" /socket=tcp:127.0.0.1:9009 > "$site/fastcgi.log" 2>&1 &
+echo $! > "$site/fastcgi.pid"
 nginx -c "$site/nginx.conf"
 
 base=http://127.0.0.1:$port
