@@ -697,7 +697,8 @@ Public Class Billing_RefundRequestView
                                 End If
 
                             Else
-                                newQuantity = CType(hdfNet.Value, Decimal)
+                                hdfNet.Value = Convert.ToDecimal(hdfNet.Value) * Convert.ToDecimal(CType(rptProcedure.Items(i).FindControl("hfpdquantity"), HtmlInputHidden).Value)
+                                newQuantity = FormatNumber(Convert.ToDecimal(hdfNet.Value) - Convert.ToDecimal(IIf(IsDBNull(dtBillingAmtStatus.Rows(0)("REFUNDAMT")), 0, dtBillingAmtStatus.Rows(0)("REFUNDAMT"))) - Convert.ToDecimal(IIf(IsDBNull(dtBillingAmtStatusOp.Rows(0)("RFN_RATE")), 0, dtBillingAmtStatusOp.Rows(0)("RFN_RATE"))), CType(hidDecimalCount.Value, Integer))
                             End If
 
 
@@ -814,6 +815,7 @@ Public Class Billing_RefundRequestView
 
                 End If
 
+                hdfactualiparate.Value = FormatNumber(avlbRate, CType(hidDecimalCount.Value, Integer))
                 If (hdfactualiparate.Value = "") Then
                     hdfactualiparate.Value = FormatNumber(0, CType(hidDecimalCount.Value, Integer))
                 End If

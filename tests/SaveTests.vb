@@ -52,6 +52,10 @@ Public Class SaveTests
         Assert.Equal(before, Requests())
         Assert.Equal({"Info: Data saved successfully"}, Site.Messages(SaveOn(site, Site.OutPatientBill, "rptProcedure$ctl01$chkclose", "on", "txtRemark", "x")))
         Assert.Equal({"Warning: The procedure already saved"}, Site.Messages(SaveOn(site, Site.OutPatientBill, "rptProcedure$ctl01$chkclose", "on", "txtRemark", "x")))
+        ' A page opened before another request took the rest of the half-refunded X-Ray.
+        Dim stale As String = site.Open(Site.InPatientBill)
+        Assert.Equal({"Info: Data saved successfully"}, Site.Messages(SaveOn(site, Site.InPatientBill, "rptProcedure$ctl02$chkclose", "on", "txtRemark", "x")))
+        Assert.Equal({"Warning: The procedure already saved"}, Site.Messages(site.Save(Site.InPatientBill, stale, Changes("rptProcedure$ctl02$chkclose", "on", "txtRemark", "x"))))
     End Sub
 
     <Fact>
@@ -88,6 +92,7 @@ Public Class SaveTests
         ' Nothing settled, refunded or requested: the amount shown when the page opened is the limit.
         Site.Query("UPDATE advance SET adn_settled = @p0", 0D)
         Assert.Equal({"Warning: The rate should be less than actual rate  1,000.00."}, Site.Messages(SaveOn(site, Site.Advance, "chkSelAll", "on", "txtRate", "1200", "txtRemark", "x")))
+        Assert.Equal({"Warning: The rate should be less than actual rate  1,000.00."}, Site.Messages(SaveOn(site, Site.Advance, "chkSelAll", "on", "txtRate", "1200", "hdfactualiparate", "1200", "txtRemark", "x")))
         Assert.Equal(1, Requests())
     End Sub
 
