@@ -943,6 +943,7 @@ Public Class Billing_RefundRequestView
 
         Catch ex As Exception
             _genfun.AddToLogFile("Method : " & System.Reflection.MethodBase.GetCurrentMethod().Name & " , Exception: " & ex.Message & " Exception Path : " & System.Web.HttpContext.Current.Request.RawUrl, ex, "", "")
+            RunScript("ShowError('Error','Data cannot be saved')")
         End Try
     End Sub
 
@@ -1010,7 +1011,7 @@ Public Class Billing_RefundRequestView
                 End If
 
                 If IsDBNull(dvRefundProcedure.Row("PDN_QTY")) Then
-                    pdnqty = ""
+                    pdnqty = "0"
 
                 Else
                     pdnqty = dvRefundProcedure.Row("PDN_QTY").ToString()
@@ -1019,7 +1020,7 @@ Public Class Billing_RefundRequestView
 
 
                 If IsDBNull(dvRefundProcedure.Row("PDN_QTY")) Then
-                    totalqty = dvRefundProcedure.Row("PDN_QTY").ToString()
+                    totalqty = "0"
 
                 Else
                     totalqty = dvRefundProcedure.Row("PDN_QTY").ToString()
