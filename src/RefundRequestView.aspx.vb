@@ -256,7 +256,7 @@ Public Class Billing_RefundRequestView
                             Exit Sub
                         End If
 
-                        If (Not (Convert.ToDecimal(totalcollected) = Convert.ToDecimal(netrate))) Then
+                        If (Not (totalcollected = Convert.ToDecimal(netrate))) Then
 
                             If (Not totalcollected > 0) Then
                                 If Not cmbcacr.SelectedValue = "R" Then
@@ -420,7 +420,7 @@ Public Class Billing_RefundRequestView
                             Exit Sub
                         End If
 
-                        If (Not (Convert.ToDecimal(totalcollected) = Convert.ToDecimal(netrate))) Then
+                        If (Not (totalcollected = Convert.ToDecimal(netrate))) Then
 
                             If (Not totalcollected > 0) Then
                                 If Not cmbcacr.SelectedValue = "R" Then
@@ -430,7 +430,7 @@ Public Class Billing_RefundRequestView
                                     Exit Sub
                                 End If
 
-                            ElseIf Not (Convert.ToDecimal(totalcollected) = Convert.ToDecimal(netrate)) Then
+                            ElseIf Not (totalcollected = Convert.ToDecimal(netrate)) Then
 
                                 If Not cmbcacr.SelectedValue = "R" Then
                                     _genfun.RunScript(Me, "ShowError('Warning','Bill amount is not fully collected.Unsettled Credit bill can return as credit only');", False)
@@ -530,7 +530,7 @@ Public Class Billing_RefundRequestView
                                     netrate = netrate - Convert.ToDecimal(refundamt)
                                 End If
 
-                                If (Not (Convert.ToDecimal(totalcollected) = Convert.ToDecimal(netrate))) Then
+                                If (Not (totalcollected = Convert.ToDecimal(netrate))) Then
 
                                     If (Not cmbcacr.SelectedValue = "R") Then
                                         If (totalcollected > 0) Then
@@ -693,7 +693,7 @@ Public Class Billing_RefundRequestView
 
                                 If (dtBillingAmtStatusOp.Rows.Count > 0) Then
                                     newqty = FormatNumber(Convert.ToDecimal(IIf(IsDBNull(dtBillingAmtStatusOp.Rows(0)("RFN_RATE")) = True, FormatNumber(0, CType(hidDecimalCount.Value, Integer)), dtBillingAmtStatusOp.Rows(0)("RFN_RATE"))), CType(hidDecimalCount.Value, Integer))
-                                    newQuantity = FormatNumber(Convert.ToDecimal(ItemRefundamt), CType(hidDecimalCount.Value, Integer)) - FormatNumber(Convert.ToDecimal(newqty), CType(hidDecimalCount.Value, Integer))
+                                    newQuantity = FormatNumber(ItemRefundamt, CType(hidDecimalCount.Value, Integer)) - FormatNumber(newqty, CType(hidDecimalCount.Value, Integer))
                                 End If
 
                             Else
@@ -766,7 +766,7 @@ Public Class Billing_RefundRequestView
                     If (dtAdvSettledRefundStatus.Rows.Count > 0) Then
 
                         actualtotamt = FormatNumber(Convert.ToDecimal(hdfNet.Value), CType(hidDecimalCount.Value, Integer))
-                        totamt = FormatNumber(Convert.ToDecimal(avlbRate), CType(hidDecimalCount.Value, Integer))
+                        totamt = FormatNumber(avlbRate, CType(hidDecimalCount.Value, Integer))
 
 
                         If (Convert.ToDecimal(refundamt) = Convert.ToDecimal(hdfNet.Value)) Then
@@ -776,7 +776,7 @@ Public Class Billing_RefundRequestView
                             _genfun.RunScript(Me, "ShowError('Warning',' Advance already refunded or settled. Cannot send refund request');", True)
                             Exit Sub
 
-                        ElseIf ((Convert.ToDecimal(hdfNet.Value) > Convert.ToDecimal(avlbRate)) And (Convert.ToDecimal(avlbRate) > 0)) Then
+                        ElseIf ((Convert.ToDecimal(hdfNet.Value) > avlbRate) And (avlbRate > 0)) Then
 
                             If (Convert.ToDecimal(txtRate.Value) > avlbRate) Then
 
@@ -1120,7 +1120,7 @@ Public Class Billing_RefundRequestView
                         ratestatus = Convert.ToDecimal(IIf(IsDBNull(dssavedAmt.Rows(0)("RFN_RATE")) = True, "0", dssavedAmt.Rows(0)("RFN_RATE")))
 
                         If (ratestatus > 0) Then
-                            newQty = totalqty - (Convert.ToDecimal(ratestatus) / Convert.ToDecimal(hdfrate.Value))
+                            newQty = totalqty - (ratestatus / Convert.ToDecimal(hdfrate.Value))
                             If newQty < 0 Then
                                 newQty = 0
                             End If
@@ -1132,10 +1132,10 @@ Public Class Billing_RefundRequestView
                         totalqty = FormatNumber(totalqty, 2)
                         newQty = FormatNumber(newQty, 2)
                         Dim cqtotal As HtmlTableCell = e.Item.FindControl("tdItemQty")
-                        cqtotal.InnerText = FormatNumber(Convert.ToDecimal(newQty), 2)
+                        cqtotal.InnerText = FormatNumber(newQty, 2)
                         CType(e.Item.FindControl("hfqtyactual"), HtmlInputHidden).Value = newQty
                         CType(e.Item.FindControl("txtQty"), HtmlInputText).Value = FormatNumber(newQty, 2)
-                        avlbamt = ((Convert.ToDecimal(pdnqty) * Convert.ToDecimal(cqnetamount)) - (ratestatus + totalrefundamount))
+                        avlbamt = ((Convert.ToDecimal(pdnqty) * cqnetamount) - (ratestatus + totalrefundamount))
                         If (avlbamt > 0) And (newQty > 0) Then
 
                             newrate = ((Convert.ToDecimal(pdnqty) * Convert.ToDecimal(hdfrate.Value)) - ((ratestatus + totalrefundamount) + decrate)) / FormatNumber(newQty, 2)
@@ -1143,12 +1143,12 @@ Public Class Billing_RefundRequestView
                             CType(e.Item.FindControl("txtRate"), HtmlInputText).Value = FormatNumber(hdfrate.Value, CType(hidDecimalCount.Value, Integer))
                             CType(e.Item.FindControl("hfNtrate"), HtmlInputHidden).Value = hdfrate.Value
 
-                            CType(e.Item.FindControl("hfpdnrate"), HtmlInputHidden).Value = FormatNumber(Convert.ToDecimal(newrate), CType(decimalCount, Integer))
-                            pdnrate = FormatNumber(Convert.ToDecimal(newrate), CType(decimalCount, Integer))
+                            CType(e.Item.FindControl("hfpdnrate"), HtmlInputHidden).Value = FormatNumber(newrate, CType(decimalCount, Integer))
+                            pdnrate = FormatNumber(newrate, CType(decimalCount, Integer))
 
                         Else
                             CType(e.Item.FindControl("txtRate"), HtmlInputText).Value = FormatNumber(Convert.ToDecimal(hdfrate.Value), CType(decimalCount, Integer))
-                            CType(e.Item.FindControl("hfpdnrate"), HtmlInputHidden).Value = FormatNumber(Convert.ToDecimal(Convert.ToDecimal(hdfrate.Value)), CType(decimalCount, Integer))
+                            CType(e.Item.FindControl("hfpdnrate"), HtmlInputHidden).Value = FormatNumber(Convert.ToDecimal(hdfrate.Value), CType(decimalCount, Integer))
 
 
                             pdnrate = FormatNumber(Convert.ToDecimal(hdfrate.Value), CType(decimalCount, Integer))
@@ -1219,10 +1219,10 @@ Public Class Billing_RefundRequestView
                         End If
 
                         Dim tdcoltotal As HtmlTableCell = e.Item.FindControl("tdItemQty")
-                        tdcoltotal.InnerText = CType(newQty, Decimal)
+                        tdcoltotal.InnerText = newQty
 
-                        CType(e.Item.FindControl("hfqtyactual"), HtmlInputHidden).Value = CType(newQty, Decimal)
-                        CType(e.Item.FindControl("txtQty"), HtmlInputText).Value = CType(newQty, Decimal)
+                        CType(e.Item.FindControl("hfqtyactual"), HtmlInputHidden).Value = newQty
+                        CType(e.Item.FindControl("txtQty"), HtmlInputText).Value = newQty
                         If disper = "" Then
                             disper = 0
                         End If
@@ -1413,7 +1413,7 @@ Public Class Billing_RefundRequestView
 
 
                                 newActualitemAmts = FormatNumber(Convert.ToDecimal(hdfNet.Value), CType(hidDecimalCount.Value, Integer))
-                                newRefunAmt = FormatNumber(Convert.ToDecimal(TotalAvlAmount), CType(hidDecimalCount.Value, Integer))
+                                newRefunAmt = FormatNumber(TotalAvlAmount, CType(hidDecimalCount.Value, Integer))
 
                                 If (Convert.ToDecimal(refundamt) = Convert.ToDecimal(hdfNet.Value)) Then
                                     chkSelAll.Checked = False
@@ -1422,7 +1422,7 @@ Public Class Billing_RefundRequestView
                                     _genfun.RunScript(Me, "ShowError('Warning',' Advance already refunded or settled. Cannot send refund request');", True)
                                     Exit Sub
 
-                                ElseIf ((Convert.ToDecimal(hdfNet.Value) > Convert.ToDecimal(TotalAvlAmount)) And (Convert.ToDecimal(TotalAvlAmount) > 0)) Then
+                                ElseIf ((Convert.ToDecimal(hdfNet.Value) > TotalAvlAmount) And (TotalAvlAmount > 0)) Then
 
 
                                     If (Convert.ToDecimal(txtRate.Value) > TotalAvlAmount) Then
