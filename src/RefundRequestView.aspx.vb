@@ -68,11 +68,11 @@ Public Class Billing_RefundRequestView
 
             If Not IsPostBack Then
 
-                Dim _dateTable As New DataTable
+                Dim _AssambilltypeTable As New DataTable
                 Dim _RefundRequestBLL As New RefundRequestBLL
-                _dateTable = _RefundRequestBLL.GetAssameBillType(CType(Session("HoCode"), String))
-                If _dateTable.Rows.Count > 0 Then
-                    hfAutoApprove.Value = _dateTable.Rows(0)("MHC_REFUNDAUTOAPPROVE").ToString()
+                _AssambilltypeTable = _RefundRequestBLL.GetAssameBillType(CType(Session("HoCode"), String))
+                If _AssambilltypeTable.Rows.Count > 0 Then
+                    hfAutoApprove.Value = _AssambilltypeTable.Rows(0)("MHC_REFUNDAUTOAPPROVE").ToString()
                 End If
 
 
@@ -1344,7 +1344,6 @@ Public Class Billing_RefundRequestView
         Try
             Dim _refundrequestBll As New RefundRequestBLL
             Dim ds As New DataTable
-            Dim _genfun As New GenFunction
 
             _hospSettingsDto = _HospitalBll.Retrieve(_criteria)(0)
             If _hospSettingsDto.HospitalDecimal <> "" Then
